@@ -397,7 +397,7 @@ Public Class FrmWebBrowserChrome
     End Sub
 
     Private Sub ReportIssueToolStripItem_Click(sender As System.Object, e As System.EventArgs) Handles ReportIssueToolStripItem.Click
-        System.Diagnostics.Process.Start("https://help.support.example/1/sp/ticket")
+        WebService.LaunchBrowseWindow("https://help.support.example/1/sp/ticket", "")
     End Sub
 
     Private Sub DevToolsToolStripItem_Click(sender As System.Object, e As System.EventArgs) Handles DevToolsToolStripItem.Click

@@ -80,10 +80,10 @@ Public Class Login
 
     Private Sub linkForgot_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles linkForgot.LinkClicked
         If linkForgot.Text.ToLower() = "update" Then
-            Process.Start("https://www.microsoft.com/en-us/download/internet-explorer.aspx") ' Opens link in default browser
+            WebService.LaunchBrowseWindow("https://www.microsoft.com/en-us/download/internet-explorer.aspx", "") ' Opens link in default browser
             Call Main.CloseApp()
         Else
-            Process.Start(Main.gMainDomain + "/evlatro/agent/passwordreminder.aspx")
+            WebService.LaunchBrowseWindow(Main.gMainDomain + "/evlatro/agent/passwordreminder.aspx", "")
         End If
     End Sub
 
@@ -125,6 +125,7 @@ Public Class Login
 
                 If response.Status = "success" Then
                     ' Login successful
+                    gUserName = txtUsername.Text
                     _url = gMainDomain + response.RedirectTo
                     _cookies = response.Cookies
 

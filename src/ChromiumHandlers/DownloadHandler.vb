@@ -27,10 +27,7 @@ Public Class DownloadHandler : Implements IDownloadHandler
 
       If Main.gOpenDownloadFolder = True Then
         If String.IsNullOrEmpty(downloadItem.FullPath) = False Then
-          Dim psi As New ProcessStartInfo()
-          psi.FileName = Path.GetDirectoryName(downloadItem.FullPath)
-          psi.Verb = "open"
-          Process.Start(psi)
+          WebService.LaunchBrowseWindow(Path.GetDirectoryName(downloadItem.FullPath), "")
 
           Dim p = Process.GetProcessesByName("explorer")
           For Each p2 As Process In p

@@ -14,11 +14,11 @@ Public Class JavaScriptHandler
 
     Public Sub LaunchXURL(url As String)
         Dim target As Uri = Nothing
-        ' Only absolute http or https links reach Process.Start; any other scheme or relative text
+        ' Only absolute http or https links reach the system browser; any other scheme or relative text
         ' is ignored.
         If Not Uri.TryCreate(url, UriKind.Absolute, target) Then Exit Sub
         If target.Scheme <> Uri.UriSchemeHttp AndAlso target.Scheme <> Uri.UriSchemeHttps Then Exit Sub
-        System.Diagnostics.Process.Start(target.AbsoluteUri)
+        WebService.LaunchBrowseWindow(target.AbsoluteUri, "")
     End Sub
 
     ''' <summary>
