@@ -148,8 +148,12 @@ Public Class ChromiumWebBrowser
         Loop
     End Sub
 
-    ''' <summary>An exception in the host's event handler is logged and does not stop the browser.</summary>
+    ''' <summary>
+    ''' Raises an event on the worker; a closed browser raises none, as CEF does after closing. An
+    ''' exception in the host's event handler is logged and does not stop the browser.
+    ''' </summary>
     Private Sub Raise(handler As Action)
+        If _closed Then Return
         Try
             handler()
         Catch ex As Exception
