@@ -274,7 +274,7 @@ Public Class JobTests
         Start()
         Assert.True(Ui(Function() Browser.extraTimer.Enabled AndAlso Browser.extraTimer.Interval = 180000))
         Dim garbage = MakeGarbage()
-        Ui(Sub() GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Browser.extraTimer, {EventArgs.Empty}))
+        Tick(Browser.extraTimer)
         Assert.False(garbage.IsAlive)
     End Sub
 

@@ -76,13 +76,27 @@ Friend Module Program
     ''' </summary>
     Public Sub SignIn(user As String, password As String, Optional restart As Boolean = True)
         If restart Then Start()
+        Submit(user, password)
+        WaitFor(Function() Browser.Text = "Main Operator Panel" AndAlso Not Browser.pnlLoading.Visible)
+        WaitFor(Function() Browser.IsJSObjectPresent("winApp").Result)
+    End Sub
+
+    ''' <summary>
+    ''' Types the user name and password into the Login form and clicks Go.
+    ''' </summary>
+    Public Sub Submit(user As String, password As String)
         Ui(Sub()
                Forms.Login.txtUsername.Text = user
                Forms.Login.txtPassword.Text = password
                Forms.Login.btnLogin.PerformClick()
            End Sub)
-        WaitFor(Function() Browser.Text = "Main Operator Panel" AndAlso Not Browser.pnlLoading.Visible)
-        WaitFor(Function() Browser.IsJSObjectPresent("winApp").Result)
+    End Sub
+
+    ''' <summary>
+    ''' What the timer's next tick raises, without waiting for it.
+    ''' </summary>
+    Public Sub Tick(timer As System.Windows.Forms.Timer)
+        Ui(Sub() GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(timer, {EventArgs.Empty}))
     End Sub
 
     Public ReadOnly Property Forms As DraraLia.My.MyProject.MyForms

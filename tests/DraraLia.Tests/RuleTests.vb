@@ -19,11 +19,7 @@ Public Class RuleTests
     <Fact>
     Public Sub RefusedSignInShowsTheReasonInRed()
         Start()
-        Ui(Sub()
-               Forms.Login.txtUsername.Text = "oldop"
-               Forms.Login.txtPassword.Text = "wrong"
-               Forms.Login.btnLogin.PerformClick()
-           End Sub)
+        Submit("oldop", "wrong")
         WaitFor(Function() Ui(Function() Forms.Login.lblInfoLabel.Visible))
         Assert.Equal("Invalid username or password", Ui(Function() Forms.Login.lblInfoLabel.Text))
         Assert.Equal(Color.Red, Ui(Function() Forms.Login.lblInfoLabel.ForeColor))
@@ -33,22 +29,14 @@ Public Class RuleTests
     <Fact>
     Public Sub EmptyPasswordSendsNothing()
         Start()
-        Ui(Sub()
-               Forms.Login.txtUsername.Text = "oldop"
-               Forms.Login.txtPassword.Text = ""
-               Forms.Login.btnLogin.PerformClick()
-           End Sub)
+        Submit("oldop", "")
         Assert.True(Ui(Function() Forms.Login.btnLogin.Visible AndAlso Not Forms.Login.picLoading.Visible AndAlso Not Forms.Login.lblInfoLabel.Visible))
     End Sub
 
     <Fact>
     Public Sub SsoAccountSkipsTheLoginFormAndEndsOnTheConsole()
         Start()
-        Ui(Sub()
-               Forms.Login.txtUsername.Text = "ssoop"
-               Forms.Login.txtPassword.Text = "anything"
-               Forms.Login.btnLogin.PerformClick()
-           End Sub)
+        Submit("ssoop", "anything")
         WaitFor(Function() Ui(Function() Browser.Visible AndAlso Not Forms.Login.Visible AndAlso Browser.IsInUrl("/evlatro/console/")))
         Assert.True(Main.gNoLoginForm AndAlso Main.gSSOForced)
     End Sub
@@ -197,16 +185,15 @@ Public Class RuleTests
         Main.gStartTime = Now.AddSeconds(-1)
         Main.iLogOFFTime = 0
         Dim lastInput = GetType(clsIdle).GetField("_lastInput", BindingFlags.Static Or BindingFlags.NonPublic)
-        Dim tick = Sub() Ui(Sub() GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Browser.mainTimer, {EventArgs.Empty}))
         Try
             lastInput.SetValue(Nothing, DateTime.UtcNow.AddHours(-2))
-            tick()
+            Tick(Browser.mainTimer)
             Assert.True(Main.bOnline)
             lastInput.SetValue(Nothing, DateTime.UtcNow.AddSeconds(-10))
-            tick()
+            Tick(Browser.mainTimer)
             Assert.False(Main.bOnline)
             Ui(Sub() Main.MakeMeOnlineChrome(False, False))
-            tick()
+            Tick(Browser.mainTimer)
             Assert.True(Main.bOnline)
         Finally
             Main.iLogOFFTime = 30
