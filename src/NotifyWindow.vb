@@ -49,7 +49,6 @@ Public Class NotifyWindow
     ''' </summary>
     Public Sub Notify()
         Dim back As Color = _notification.Color
-        If back.IsEmpty Then back = SystemColors.Info
         Me.BackColor = back
         ' Dark text on light colours, white text on dark ones (perceived brightness).
         Me.ForeColor = If(back.R * 299 + back.G * 587 + back.B * 114 > 150000, Color.Black, Color.White)
