@@ -80,7 +80,7 @@ Public Class JobTests
     <Fact>
     Public Sub PageEventShowsAnAlert()
         SignIn("oldop", "oldpass")
-        Main.gStartTime = Now.AddSeconds(-1)
+        AlertsDue()
         WaitFor(Function() Main.bOnline)
         Notify("oldop", OldPanelChat)
         WaitFor(Function() OpenForms(Of NotifyWindow)().Any(Function(w) w.lblTitle.Text = "Incoming Chat" AndAlso w.lblBody.Text = "A visitor waits"))
@@ -89,7 +89,7 @@ Public Class JobTests
     <Fact>
     Public Sub AlertClickOpensTheCallWindowAndThePanel()
         SignIn("oldop", "oldpass")
-        Main.gStartTime = Now.AddSeconds(-1)
+        AlertsDue()
         Ui(Sub() Browser.WindowState = FormWindowState.Minimized)
         Notify("oldop", "{""type"":""call"",""event"":""operator_transfer"",""key"":123,""attributes"":{""title"":""Call for you"",""subtitle"":""Transfer""}}")
         WaitFor(Function() OpenForms(Of NotifyWindow)().Any())

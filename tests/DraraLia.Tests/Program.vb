@@ -189,6 +189,15 @@ Friend Module Program
     End Function
 
     ''' <summary>
+    ''' Lets the next alert through the rules on time: past the start time, and not within three
+    ''' seconds of an earlier test's chat alert.
+    ''' </summary>
+    Public Sub AlertsDue()
+        DraraLia.Main.gStartTime = Now.AddSeconds(-1)
+        DraraLia.Main.gLastChatNotification = Date.MinValue
+    End Sub
+
+    ''' <summary>
     ''' Queues an event for the operator's console page on the server stand-in.
     ''' </summary>
     Public Sub Notify(user As String, json As String)

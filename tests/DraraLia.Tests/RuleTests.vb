@@ -81,7 +81,7 @@ Public Class RuleTests
                     End Function
         Main.gStartTime = Now.AddSeconds(30)
         Assert.False(shown("chat", "transferred"))
-        Main.gStartTime = Now.AddSeconds(-1)
+        AlertsDue()
         Main.bOnline = True
         Assert.True(shown("chat", "waiting_to_begin"))
         Assert.False(shown("chat", "transferred"))
@@ -115,7 +115,7 @@ Public Class RuleTests
             Main.oVoice = New SpeechLib.SpVoice()
             Main.bSpeechAvailable = True
             Main.gAlertType = Main.AlertType.Voice
-            Main.gStartTime = Now.AddSeconds(-1)
+            AlertsDue()
             Ui(Sub() Call New NotificationHandler().ShowMessage(Payload("call", "created", "{""title"":""Callback requested"",""subtitle"":""S""}")))
             WaitFor(Function() File.Exists(spoken) AndAlso File.ReadAllText(spoken).Contains("-v gmw/en Callback requested"))
         Finally
@@ -155,11 +155,11 @@ Public Class RuleTests
     <Fact>
     Public Sub PageCallsUpdateTheCallWindowAndLogErrors()
         SignIn("oldop", "oldpass")
-        Main.gStartTime = Now.AddSeconds(-1)
+        AlertsDue()
         Notify("oldop", "{""type"":""call"",""event"":""forward_connected"",""key"":55,""attributes"":{""title"":""Call forwarded""}}")
         WaitFor(Function() Page("callbacks", "data-call") = "55")
         Browser.ExecuteJS("winApp.reportError('page failed', 'console.js', 12)")
-        WaitFor(Function() File.ReadAllText(Main.LogFilePath).Contains("page failed | console.js | 12"))
+        WaitFor(Function() File.Exists(Main.LogFilePath) AndAlso File.ReadAllText(Main.LogFilePath).Contains("page failed | console.js | 12"))
     End Sub
 
     <Fact>
