@@ -240,10 +240,13 @@ Public Class JobTests
     Public Sub MinimizeAndHidePauseTheGridCloseMinimizesExitEnds()
         SignIn("oldop", "oldpass")
         WaitFor(Function() Main.bOnline)
+        ' Each change of the window starts grid refreshes that finish a moment later: let them.
+        Thread.Sleep(1000)
         Ui(Sub() Browser.Hide())
         WaitFor(Function() Page("bRefreshGrid", "rel") = "2")
         Ui(Sub() Browser.OperatorPanelToolStripMenuItem.PerformClick())
         WaitFor(Function() Page("bRefreshGrid", "rel") = "1")
+        Thread.Sleep(1000)
         Ui(Sub() Browser.WindowState = FormWindowState.Minimized)
         WaitFor(Function() Page("bRefreshGrid", "rel") = "2")
         Ui(Sub() Browser.OperatorPanelToolStripMenuItem.PerformClick())
