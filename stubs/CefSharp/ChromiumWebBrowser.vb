@@ -247,9 +247,11 @@ Public Class ChromiumWebBrowser
 
 #Region " Requests "
     ''' <summary>
-    ''' One request with this browser's cookies. Redirects are followed here, so RequestHandler is
-    ''' asked for each hop and each hop's cookies are kept. Files and about:blank are served
-    ''' without the network. A failure throws CefLoadException with Chromium's code.
+    ''' One request with this browser's cookies, each on a new connection, so that none that the
+    ''' server has dropped meanwhile is reused (Chromium sends such a request again on a new one).
+    ''' Redirects are followed here, so RequestHandler is asked for each hop and each hop's cookies
+    ''' are kept. Files and about:blank are served without the network. A failure throws
+    ''' CefLoadException with Chromium's code.
     ''' </summary>
     Friend Function Fetch(url As String, method As String, headers As IDictionary(Of String, String), body As String, isNavigation As Boolean, browser As IBrowser) As FetchResult
         For hop = 0 To 20
@@ -269,6 +271,7 @@ Public Class ChromiumWebBrowser
             Dim web = DirectCast(WebRequest.Create(target), HttpWebRequest)
             web.Method = method
             web.AllowAutoRedirect = False
+            web.KeepAlive = False
             web.CookieContainer = _jar
             web.Proxy = Nothing
             web.UserAgent = "Mozilla/5.0 Chrome/104.0 CefSharp stand-in"
