@@ -123,7 +123,8 @@ Public Class ChromiumWebBrowser
 
     ''' <summary>
     ''' Raises IsBrowserInitializedChanged, then runs the queued work and the current page's due
-    ''' timers in order until the browser closes.
+    ''' timers in order until the browser closes. As with CEF, where a script sent to the page
+    ''' before the browser closes still runs, the work queued by then is run before it ends.
     ''' </summary>
     Private Sub Run()
         _IsBrowserInitialized = True
@@ -136,12 +137,12 @@ Public Class ChromiumWebBrowser
                     If wait = 0 Then Exit Do
                     Monitor.Wait(_queue, wait)
                 Loop
-                If _closed Then Return
+                If _closed AndAlso _queue.Count = 0 Then Return
                 If _queue.Count > 0 Then work = _queue.Dequeue()
             End SyncLock
             Try
                 If work IsNot Nothing Then work()
-                If _page IsNot Nothing Then _page.RunDueTimers()
+                If _page IsNot Nothing AndAlso Not _closed Then _page.RunDueTimers()
             Catch ex As Exception
                 Cef.Log(LogSeverity.Error, "Browser worker: " & ex.ToString())
             End Try
@@ -187,11 +188,16 @@ Public Class ChromiumWebBrowser
         MyBase.Dispose(disposing)
     End Sub
 
+    ''' <summary>
+    ''' Waits a few seconds for the work queued before the close, as Cef.Shutdown at the program's
+    ''' exit waits for its browsers to close.
+    ''' </summary>
     Private Sub Close()
         SyncLock _queue
             _closed = True
             Monitor.PulseAll(_queue)
         End SyncLock
+        If _worker IsNot Nothing AndAlso _worker IsNot Thread.CurrentThread Then _worker.Join(5000)
     End Sub
 #End Region
 
