@@ -240,7 +240,8 @@ Public Class JobTests
     Public Sub MinimizeAndHidePauseTheGridCloseMinimizesExitEnds()
         SignIn("oldop", "oldpass")
         WaitFor(Function() Main.bOnline)
-        ' Each change of the window starts grid refreshes that finish a moment later: let them.
+        ' Each change of the window starts grid refreshes, and the window manager carries it out, a
+        ' moment later: let them finish.
         Thread.Sleep(1000)
         Ui(Sub() Browser.Hide())
         WaitFor(Function() Page("bRefreshGrid", "rel") = "2")
@@ -251,6 +252,7 @@ Public Class JobTests
         WaitFor(Function() Page("bRefreshGrid", "rel") = "2")
         Ui(Sub() Browser.OperatorPanelToolStripMenuItem.PerformClick())
         WaitFor(Function() Page("bRefreshGrid", "rel") = "1")
+        Thread.Sleep(1000)
         Ui(Sub() Browser.Close())
         WaitFor(Function() Ui(Function() Browser.WindowState = FormWindowState.Minimized AndAlso Not Browser.IsDisposed))
         Ui(Sub() Browser.ExitToolStripMenuItem.PerformClick())
