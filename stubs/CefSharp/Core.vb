@@ -105,7 +105,9 @@ Friend NotInheritable Class CookieManager
             Dim c As New System.Net.Cookie(cookie.Name, cookie.Value, If(String.IsNullOrEmpty(cookie.Path), "/", cookie.Path)) With {.Secure = cookie.Secure, .HttpOnly = cookie.HttpOnly}
             ' A domain equal to the url's host stays host-only, as the jar then sets it itself.
             If If(cookie.Domain, "").TrimStart("."c) <> "" AndAlso Not cookie.Domain.TrimStart("."c).Equals(target.Host, StringComparison.OrdinalIgnoreCase) Then c.Domain = cookie.Domain
-            If cookie.Expires.HasValue AndAlso cookie.Expires.Value <> DateTime.MinValue Then c.Expires = cookie.Expires.Value
+            ' As in CEF, a cookie whose expiry has passed (DateTime.MinValue among them) is not kept.
+            If cookie.Expires.HasValue AndAlso cookie.Expires.Value <= DateTime.Now Then Return True
+            If cookie.Expires.HasValue Then c.Expires = cookie.Expires.Value
             _jar.Add(target, c)
             Return True
         Catch ex As Exception
