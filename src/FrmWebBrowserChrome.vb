@@ -382,7 +382,13 @@ Public Class FrmWebBrowserChrome
 
         ' The update check is a plain text match on the reply, ignoring case. Choosing Yes opens
         ' the download page, removes the tray icon and closes the app.
-        pc = New WebClient().DownloadString(gMainDomain + "/evlatro/webservices/checkversion.aspx?ver=" + Application.ProductVersion)
+        ' A check that fails (no network, server down) is logged and changes nothing.
+        Try
+            pc = New WebClient().DownloadString(gMainDomain + "/evlatro/webservices/checkversion.aspx?ver=" + Application.ProductVersion)
+        Catch ex As Exception
+            Main.LogIT(ex.Message & " | FrmWebBrowserChrome.UpdateToolStripItem_Click")
+            Return
+        End Try
         If pc.ToLower.Contains("new version available") Then
             Select Case MsgBox("A new version is available. Would you like to download and install the new version?", MsgBoxStyle.YesNo, "New version")
                 Case MsgBoxResult.Yes
@@ -470,7 +476,7 @@ Public Class FrmWebBrowserChrome
                 SettingsMenu.BackColor = Nothing
                 SettingsMenu.Location = New Point(SettingsMenu.Location.X, 11)
                 If IsInUrl("/console/") AndAlso Await IsElementPresent("aOnlineOffline") Then
-                    result = (Await GetAttributeValue("aOnlineOffline", "rel")).Equals("1")
+                    result = (Await GetAttributeValue("aOnlineOffline", "rel")) = "1"
                 End If
             End If
 

@@ -11,7 +11,7 @@ Public Class Login
         btnLogin.Show()
         picLoading.Hide()
 
-        If Main.chromiumBrowser Is Nothing And CheckForNewVersion() Then
+        If Main.chromiumBrowser Is Nothing AndAlso CheckForNewVersion() Then
             Call WebService.LaunchBrowseWindow(Main.gMainDomain + "/alerter", "")
             Call Main.CloseApp()
         Else
@@ -33,7 +33,7 @@ Public Class Login
 
                 If gNoLoginForm = True Then
                     If gSSOForced Then
-                        _url = gMainDomain + "/evlatro/agent/login.aspx?sso=true&u=" + txtUsername.Text.Trim()
+                        _url = gMainDomain + "/evlatro/agent/login.aspx?sso=true&u=" + Uri.EscapeDataString(txtUsername.Text.Trim())
                     Else
                         _url = gMainDomain + "/evlatro/console/?app=true"
                     End If
@@ -41,6 +41,10 @@ Public Class Login
                     _cookies = New List(Of CefSharp.Cookie)
 
                     Main.chromiumBrowser.Show()
+                    ' A browser that is ready already raises no BrowserReady, so it is sent there now.
+                    If Main.chromiumBrowser.IsReady Then
+                        Main.chromiumBrowser.Navigate(_url, _cookies)
+                    End If
                     Me.Hide()
                     btnLogin.Show()
                     picLoading.Hide()
@@ -136,11 +140,15 @@ Public Class Login
                         Main.chromiumBrowser.Navigate(_url, _cookies)
                     End If
 
-                    ' Save login details?
+                    ' Save login details, or forget those saved before
                     If chkRememberMe.Checked Then
                         My.Settings.rememberme = chkRememberMe.Checked
                         My.Settings.emanr = Security.EncryptText(txtUsername.Text, "Alerter")
                         My.Settings.ssap = Security.EncryptText(txtPassword.Text, "Alerter")
+                    Else
+                        My.Settings.rememberme = False
+                        My.Settings.emanr = ""
+                        My.Settings.ssap = ""
                     End If
 
                     picLoading.Hide()
@@ -151,8 +159,8 @@ Public Class Login
                     gNoLoginForm = True
                     gSSOForced = True
                     My.Settings.rememberme = chkRememberMe.Checked
-                    My.Settings.emanr = Security.EncryptText(txtUsername.Text, "Alerter")
-                    My.Settings.ssap = Security.EncryptText(txtPassword.Text, "Alerter")
+                    My.Settings.emanr = If(chkRememberMe.Checked, Security.EncryptText(txtUsername.Text, "Alerter"), "")
+                    My.Settings.ssap = If(chkRememberMe.Checked, Security.EncryptText(txtPassword.Text, "Alerter"), "")
 
                     login_Load(e, e)
 
@@ -170,6 +178,9 @@ Public Class Login
             End If
         Catch ex As Exception
             Call LogIT(ex.Message.ToString())
+            ' Give the login button back, so the user can try again
+            btnLogin.Show()
+            picLoading.Hide()
         End Try
     End Sub
 

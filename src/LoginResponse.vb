@@ -24,7 +24,7 @@ Public Class LoginResponse
 
     ''' <summary>
     ''' Copies the .NET cookie into a new CefSharp cookie so the signed-in session can carry over
-    ''' into the embedded browser.
+    ''' into the embedded browser. A session cookie (no expiry, Date.MinValue) stays a session cookie.
     ''' </summary>
     Public Sub AddCookie(cookie As System.Net.Cookie)
         Dim c As New CefSharp.Cookie With {
@@ -33,7 +33,7 @@ Public Class LoginResponse
             .Domain = cookie.Domain,
             .HttpOnly = cookie.HttpOnly,
             .Path = cookie.Path,
-            .Expires = cookie.Expires
+            .Expires = If(cookie.Expires = Date.MinValue, New Date?(), cookie.Expires)
         }
         Cookies.Add(c)
     End Sub

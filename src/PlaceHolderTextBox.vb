@@ -26,6 +26,7 @@ Public Class PlaceHolderTextBox
 
     Private Sub removePlaceHolder()
         If (isPlaceHolder) Then
+            If Me.Text = PlaceHolderText Then Me.Text = ""
             Me.ForeColor = System.Drawing.SystemColors.WindowText
             Me.Font = New Font(Me.Font, FontStyle.Regular)
             isPlaceHolder = False

@@ -146,7 +146,7 @@ Public Class frmAlert
                         gSpeechSpeaker = dRow.SpeechSpeaker
                     ElseIf cboVOX.Items.Count > 0 Then
                         cboVOX.SelectedIndex = 0
-                        gSpeechSpeaker = 1
+                        gSpeechSpeaker = 0
                     Else
                         gSpeechSpeaker = 0
                     End If
@@ -529,6 +529,7 @@ Public Class frmAlert
             Me.Cursor = Cursors.WaitCursor
             If Trim(txtUsername.Text) = "" Or Trim(txtPassword.Text) = "" Then
                 MsgBox("Please make sure that both Username and Password are filled in.", MsgBoxStyle.Exclamation, "Alerter - Warning")
+                Me.Cursor = Cursors.Default
                 Return
             End If
             gUserName = (txtUsername.Text & "")
@@ -547,6 +548,7 @@ Public Class frmAlert
             gNewTicketAlert = CType(chkTicketEvents.Checked, Integer)
             gAutoOnline = CType(chkAutoOnline.Checked, Integer)
             Try
+                iLogOFFTime = cmbLogOFFTime.Text
                 ' The file is rewritten with a single new row holding the trimmed credentials and
                 ' all preferences.
                 If chkRemember.Checked Then
@@ -564,7 +566,6 @@ Public Class frmAlert
                     dRow.ProxyPassword = gProxyPassword
                     dRow.ProxyPort = gProxyPort
                     dRow.ProxyUserName = gProxyUserName
-                    iLogOFFTime = cmbLogOFFTime.Text
                     dRow.SpeechSpeaker = gSpeechSpeaker
                     dRow.AlertType = gAlertType
                     dRow.ShowStats = gShowStats
@@ -572,7 +573,7 @@ Public Class frmAlert
                     dRow.NewTicketAlert = gNewTicketAlert
                     dRow.AutoOnline = gAutoOnline
                     dSet.Main.AddMainRow(dRow)
-                    If Dir(ConfigDirname) = "" Then MkDir(ConfigDirname)
+                    If Not IO.Directory.Exists(ConfigDirname) Then MkDir(ConfigDirname)
                     dSet.WriteXml(ConfigPathname, System.Data.XmlWriteMode.IgnoreSchema)
                     dSet.Dispose()
                     dSet = Nothing

@@ -4,9 +4,9 @@
 ''' </summary>
 Public Class preferences
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        ' Hide keeps this instance, and Load runs only on its first show, so later shows do not
-        ' refill the controls from the globals.
-        Me.Hide()
+        ' Close drops this instance and its edits, so the next show makes a new one and Load refills
+        ' the controls from the globals.
+        Me.Close()
     End Sub
     Private Sub cboAlertType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAlertType.SelectedIndexChanged
         ' Index 1 is the "Voice" item, but Load tests the item text instead, so both must change
@@ -72,25 +72,31 @@ Public Class preferences
 
             Call GetOSInfo()
 
-            If oVoice Is Nothing Then
-                oVoice = New SpeechLib.SpVoice
-            End If
+            ' Without a speech engine the voice list stays empty, and the settings below are still
+            ' filled in.
+            Try
+                If oVoice Is Nothing Then
+                    oVoice = New SpeechLib.SpVoice
+                End If
 
-            Dim sSpeaker As String
+                Dim sSpeaker As String
 
-            For Each speaker As SpeechLib.ISpeechObjectToken In oVoice.GetVoices("", "")
-                sSpeaker = speaker.GetDescription(0)
-                cboVOX.Items.Add(sSpeaker)
-            Next
+                For Each speaker As SpeechLib.ISpeechObjectToken In oVoice.GetVoices("", "")
+                    sSpeaker = speaker.GetDescription(0)
+                    cboVOX.Items.Add(sSpeaker)
+                Next
+            Catch ex As Exception
+                LogIT("preferences_Load voices: " & ex.Message)
+            End Try
 
             ' With no installed voices the speaker list stays empty, so Ok saves a speaker index
             ' of -1.
             If cboVOX.Items.Count <= 0 Then
                 bSpeechAvailable = False
             Else
-                ' Preselecting the first voice gives Ok a valid speaker index even when the alert
-                ' type is not Voice.
-                cboVOX.SelectedIndex = 0
+                ' Preselecting the saved voice, else the first, gives Ok a valid speaker index even
+                ' when the alert type is not Voice.
+                cboVOX.SelectedIndex = If(gSpeechSpeaker > 0 AndAlso gSpeechSpeaker < cboVOX.Items.Count, gSpeechSpeaker, 0)
                 bSpeechAvailable = True
             End If
 
@@ -116,7 +122,7 @@ Public Class preferences
                 cboVOX.Visible = False
             End If
         Catch ex As Exception
-
+            LogIT("preferences_Load: " & ex.Message)
         End Try
     End Sub
 

@@ -40,7 +40,11 @@ Public Class JobTests
 
     <Fact>
     Public Sub SignInShowsTheConsoleWithTheSession()
-        SignIn("oldop", "oldpass")
+        Start()
+        ' A box that shows its placeholder is emptied when it takes the focus, so typing is all it holds.
+        Raise(Ui(Function() Forms.Login.txtUsername), "OnGotFocus")
+        Assert.Equal("", Ui(Function() Forms.Login.txtUsername.Text))
+        SignIn("oldop", "oldpass", restart:=False)
         Assert.True(Ui(Function() Browser.Visible AndAlso Not Forms.Login.Visible))
         Assert.True(Ui(Function() Browser.IsInUrl("/evlatro/console/")))
     End Sub
@@ -58,8 +62,14 @@ Public Class JobTests
         Start()
         Assert.Equal("oldop", Ui(Function() Forms.Login.txtUsername.Text))
         Assert.Equal("oldpass", Ui(Function() Forms.Login.txtPassword.Text))
-        DraraLia.My.MySettings.Default.rememberme = False
-        DraraLia.My.MySettings.Default.Save()
+        ' Unticked at the next sign-in, the saved user name and password are forgotten.
+        Ui(Sub() Forms.Login.chkRememberMe.Checked = False)
+        SignIn("oldop", "oldpass", restart:=False)
+        Ui(Sub() Browser.ExitToolStripMenuItem.PerformClick())
+        WaitExit()
+        DraraLia.My.MySettings.Default.Reload()
+        Assert.False(DraraLia.My.MySettings.Default.rememberme)
+        Assert.Equal("", DraraLia.My.MySettings.Default.ssap)
     End Sub
 
     <Fact>
@@ -75,6 +85,10 @@ Public Class JobTests
         Assert.True(Ui(Function() Browser.SettingsMenu.Visible AndAlso Not Browser.pnlLoading.Visible))
         WaitFor(Function() Main.bOnline)
         Assert.Equal("1", ServerStatus("oldop"))
+        ' An old panel whose status link has an empty rel reads as offline.
+        Browser.ExecuteJS("document.getElementById('aOnlineOffline').setAttribute('rel', ''); winApp = undefined")
+        Ui(Function() Browser.DocumentCompleted()).Wait()
+        Assert.False(Main.bOnline)
     End Sub
 
     <Fact>
@@ -147,6 +161,13 @@ Public Class JobTests
         WaitFor(Function() Ui(Function() Browser.Width >= Screen.PrimaryScreen.WorkingArea.Width))
         Answer("OK")
         Ui(Sub() Browser.UpdateToolStripItem.PerformClick())
+        ' With the server out of reach, the check fails and the program goes on.
+        Main.gMainDomain = "http://127.0.0.1:1"
+        Try
+            Ui(Sub() Browser.UpdateToolStripItem.PerformClick())
+        Finally
+            Main.gMainDomain = Domain
+        End Try
         Ui(Sub() Browser.ReportIssueToolStripItem.PerformClick())
         WaitOpened("/sp/ticket")
         Ui(Sub() Browser.DevToolsToolStripItem.PerformClick())

@@ -24,6 +24,23 @@ Public Class RuleTests
         Assert.Equal("Invalid username or password", Ui(Function() Forms.Login.lblInfoLabel.Text))
         Assert.Equal(Color.Red, Ui(Function() Forms.Login.lblInfoLabel.ForeColor))
         Assert.True(Ui(Function() Forms.Login.btnLogin.Visible AndAlso Not Browser.Visible))
+        ' A reply without a reason gives the Go button back as well.
+        Using server As New Net.HttpListener()
+            server.Prefixes.Add("http://127.0.0.1:8767/")
+            server.Start()
+            server.BeginGetContext(Sub(r)
+                                       Using w As New StreamWriter(server.EndGetContext(r).Response.OutputStream)
+                                           w.Write("{""Status"":""failed""}")
+                                       End Using
+                                   End Sub, Nothing)
+            Main.gMainDomain = "http://127.0.0.1:8767"
+            Try
+                Submit("oldop", "oldpass")
+                WaitFor(Function() Ui(Function() Forms.Login.btnLogin.Visible AndAlso Not Forms.Login.picLoading.Visible))
+            Finally
+                Main.gMainDomain = Domain
+            End Try
+        End Using
     End Sub
 
     <Fact>
@@ -39,6 +56,14 @@ Public Class RuleTests
         Submit("ssoop", "anything")
         WaitFor(Function() Ui(Function() Browser.Visible AndAlso Not Forms.Login.Visible AndAlso Browser.IsInUrl("/evlatro/console/")))
         Assert.True(Main.gNoLoginForm AndAlso Main.gSSOForced)
+        ' Remember me was not ticked, so nothing is saved.
+        Assert.Equal("", DraraLia.My.MySettings.Default.ssap)
+        ' After a sign-off, the browser is ready already when the SSO page is asked for.
+        SignIn("oldop", "oldpass")
+        Browser.Navigate(Domain & "/evlatro/agent/logmeoff.aspx", New List(Of CefSharp.Cookie))
+        WaitFor(Function() Forms.Login.Visible AndAlso Browser.IsInUrl("blank.htm"))
+        Submit("ssoop", "anything")
+        WaitFor(Function() Ui(Function() Browser.Visible AndAlso Browser.IsInUrl("/evlatro/console/")))
     End Sub
 #End Region
 
