@@ -49,7 +49,7 @@ Partial Class FrmWebBrowserChrome
         Me.SettingsToolStrip = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PreferencesToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.VieToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ViewToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ReloadToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToggleToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpToolStripItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -276,7 +276,7 @@ Partial Class FrmWebBrowserChrome
         'SettingsToolStrip
         '
         Me.SettingsToolStrip.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.SettingsToolStrip.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsToolStripItem, Me.VieToolStripItem, Me.HelpToolStripItem})
+        Me.SettingsToolStrip.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsToolStripItem, Me.ViewToolStripItem, Me.HelpToolStripItem})
         Me.SettingsToolStrip.Image = Global.DraraLia.My.Resources.Resources.output_onlinepngtools
         Me.SettingsToolStrip.Name = "SettingsToolStrip"
         Me.SettingsToolStrip.Size = New System.Drawing.Size(34, 24)
@@ -297,14 +297,14 @@ Partial Class FrmWebBrowserChrome
         Me.PreferencesToolStripItem.Size = New System.Drawing.Size(168, 26)
         Me.PreferencesToolStripItem.Text = "Preferences"
         '
-        'VieToolStripItem
+        'ViewToolStripItem
         '
-        Me.VieToolStripItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
-        Me.VieToolStripItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReloadToolStripItem, Me.ToggleToolStripItem})
-        Me.VieToolStripItem.Name = "VieToolStripItem"
-        Me.VieToolStripItem.RightToLeft = System.Windows.Forms.RightToLeft.Yes
-        Me.VieToolStripItem.Size = New System.Drawing.Size(127, 26)
-        Me.VieToolStripItem.Text = "View"
+        Me.ViewToolStripItem.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.ViewToolStripItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ReloadToolStripItem, Me.ToggleToolStripItem})
+        Me.ViewToolStripItem.Name = "ViewToolStripItem"
+        Me.ViewToolStripItem.RightToLeft = System.Windows.Forms.RightToLeft.Yes
+        Me.ViewToolStripItem.Size = New System.Drawing.Size(127, 26)
+        Me.ViewToolStripItem.Text = "View"
         '
         'ReloadToolStripItem
         '
@@ -413,7 +413,7 @@ Partial Class FrmWebBrowserChrome
     Friend WithEvents SettingsToolStrip As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsToolStripItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PreferencesToolStripItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents VieToolStripItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewToolStripItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ReloadToolStripItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpToolStripItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents UpdateToolStripItem As System.Windows.Forms.ToolStripMenuItem

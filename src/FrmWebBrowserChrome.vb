@@ -82,7 +82,7 @@ Public Class FrmWebBrowserChrome
     ''' </summary>
     Public Sub New()
         InitializeComponent()
-        Net.ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf AcceptAllCertifications)
+        Net.ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf ValidateServerCertificate)
         _session = New WindowsSession
         InitializeChromium()
     End Sub
@@ -184,9 +184,9 @@ Public Class FrmWebBrowserChrome
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this accepts a certificate only when there are no SSL policy errors.
+    ''' Accepts a certificate only when there are no SSL policy errors.
     ''' </summary>
-    Public Function AcceptAllCertifications(sender As Object, certification As System.Security.Cryptography.X509Certificates.X509Certificate, chain As System.Security.Cryptography.X509Certificates.X509Chain, sslPolicyErrors As System.Net.Security.SslPolicyErrors) As Boolean
+    Public Function ValidateServerCertificate(sender As Object, certification As System.Security.Cryptography.X509Certificates.X509Certificate, chain As System.Security.Cryptography.X509Certificates.X509Chain, sslPolicyErrors As System.Net.Security.SslPolicyErrors) As Boolean
         Return sslPolicyErrors = System.Net.Security.SslPolicyErrors.None
     End Function
 

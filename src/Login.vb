@@ -114,7 +114,7 @@ Public Class Login
         log.Show()
     End Sub
 
-    Private Async Sub btnLogin_Click_T(sender As Object, e As EventArgs) Handles btnLogin.Click
+    Private Async Sub btnLogin_Click(sender As Object, e As EventArgs) Handles btnLogin.Click
         Try
             ' Form validation
             If Not (txtUsername.Text.Trim = "" OrElse txtUsername.Text.Trim.ToLower = "username" OrElse txtPassword.Text.Trim = "") Then

@@ -48,7 +48,7 @@ Partial Class frmAlert
     Friend WithEvents extraTimer As System.Windows.Forms.Timer
     Friend WithEvents cboVOX As System.Windows.Forms.ComboBox
     Friend WithEvents lblVoice As System.Windows.Forms.Label
-    Friend WithEvents lbln As System.Windows.Forms.Label
+    Friend WithEvents lblAlertType As System.Windows.Forms.Label
     Friend WithEvents cboAlertType As System.Windows.Forms.ComboBox
     Friend WithEvents chkStats As System.Windows.Forms.CheckBox
     Friend WithEvents chkNewVisitorAlert As System.Windows.Forms.CheckBox
@@ -79,7 +79,7 @@ Partial Class frmAlert
         Me.chkTicketEvents = New System.Windows.Forms.CheckBox()
         Me.chkNewVisitorAlert = New System.Windows.Forms.CheckBox()
         Me.chkStats = New System.Windows.Forms.CheckBox()
-        Me.lbln = New System.Windows.Forms.Label()
+        Me.lblAlertType = New System.Windows.Forms.Label()
         Me.cboAlertType = New System.Windows.Forms.ComboBox()
         Me.lblVoice = New System.Windows.Forms.Label()
         Me.cboVOX = New System.Windows.Forms.ComboBox()
@@ -161,7 +161,7 @@ Partial Class frmAlert
         Me.pnl1.Controls.Add(Me.chkTicketEvents)
         Me.pnl1.Controls.Add(Me.chkNewVisitorAlert)
         Me.pnl1.Controls.Add(Me.chkStats)
-        Me.pnl1.Controls.Add(Me.lbln)
+        Me.pnl1.Controls.Add(Me.lblAlertType)
         Me.pnl1.Controls.Add(Me.cboAlertType)
         Me.pnl1.Controls.Add(Me.lblVoice)
         Me.pnl1.Controls.Add(Me.cboVOX)
@@ -227,13 +227,13 @@ Partial Class frmAlert
         Me.chkStats.TabIndex = 17
         Me.chkStats.Text = "Hourly Stats Broadcast"
         Me.chkStats.UseVisualStyleBackColor = True
-        'lbln
-        Me.lbln.Font = New System.Drawing.Font("Verdana", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
-        Me.lbln.Location = New System.Drawing.Point(38, 134)
-        Me.lbln.Name = "lbln"
-        Me.lbln.Size = New System.Drawing.Size(71, 23)
-        Me.lbln.TabIndex = 15
-        Me.lbln.Text = "Alert Type"
+        'lblAlertType
+        Me.lblAlertType.Font = New System.Drawing.Font("Verdana", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
+        Me.lblAlertType.Location = New System.Drawing.Point(38, 134)
+        Me.lblAlertType.Name = "lblAlertType"
+        Me.lblAlertType.Size = New System.Drawing.Size(71, 23)
+        Me.lblAlertType.TabIndex = 15
+        Me.lblAlertType.Text = "Alert Type"
         'cboAlertType
         Me.cboAlertType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboAlertType.FormattingEnabled = True

@@ -36,7 +36,7 @@ Partial Class preferences
         Me.chkTicketEvents = New System.Windows.Forms.CheckBox()
         Me.chkNewVisitorAlert = New System.Windows.Forms.CheckBox()
         Me.groupSounds = New System.Windows.Forms.GroupBox()
-        Me.lbln = New System.Windows.Forms.Label()
+        Me.lblAlertType = New System.Windows.Forms.Label()
         Me.cboAlertType = New System.Windows.Forms.ComboBox()
         Me.cboVOX = New System.Windows.Forms.ComboBox()
         Me.lblVoice = New System.Windows.Forms.Label()
@@ -200,7 +200,7 @@ Partial Class preferences
         '
         'groupSounds
         '
-        Me.groupSounds.Controls.Add(Me.lbln)
+        Me.groupSounds.Controls.Add(Me.lblAlertType)
         Me.groupSounds.Controls.Add(Me.cboAlertType)
         Me.groupSounds.Controls.Add(Me.cboVOX)
         Me.groupSounds.Controls.Add(Me.lblVoice)
@@ -213,15 +213,15 @@ Partial Class preferences
         Me.groupSounds.TabStop = False
         Me.groupSounds.Text = "Sounds"
         '
-        'lbln
+        'lblAlertType
         '
-        Me.lbln.Font = New System.Drawing.Font("Verdana", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
-        Me.lbln.ForeColor = System.Drawing.Color.FromArgb(CType(CType(20, Byte), Integer), CType(CType(40, Byte), Integer), CType(CType(89, Byte), Integer))
-        Me.lbln.Location = New System.Drawing.Point(29, 29)
-        Me.lbln.Name = "lbln"
-        Me.lbln.Size = New System.Drawing.Size(71, 23)
-        Me.lbln.TabIndex = 33
-        Me.lbln.Text = "Alert Type"
+        Me.lblAlertType.Font = New System.Drawing.Font("Verdana", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
+        Me.lblAlertType.ForeColor = System.Drawing.Color.FromArgb(CType(CType(20, Byte), Integer), CType(CType(40, Byte), Integer), CType(CType(89, Byte), Integer))
+        Me.lblAlertType.Location = New System.Drawing.Point(29, 29)
+        Me.lblAlertType.Name = "lblAlertType"
+        Me.lblAlertType.Size = New System.Drawing.Size(71, 23)
+        Me.lblAlertType.TabIndex = 33
+        Me.lblAlertType.Text = "Alert Type"
         '
         'cboAlertType
         '
@@ -315,7 +315,7 @@ Partial Class preferences
     Friend WithEvents groupAccount As Windows.Forms.GroupBox
     Friend WithEvents groupNotification As Windows.Forms.GroupBox
     Friend WithEvents groupSounds As Windows.Forms.GroupBox
-    Friend WithEvents lbln As Windows.Forms.Label
+    Friend WithEvents lblAlertType As Windows.Forms.Label
     Friend WithEvents cboAlertType As Windows.Forms.ComboBox
     Friend WithEvents cboVOX As Windows.Forms.ComboBox
     Friend WithEvents lblVoice As Windows.Forms.Label

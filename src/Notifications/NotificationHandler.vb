@@ -71,20 +71,20 @@ Public Class NotificationHandler
 
     End Sub
 
-    Private Sub NotifySound(text As String, alertWaw As AlertWav)
+    Private Sub NotifySound(text As String, alertWav As AlertWav)
         Try
             If Main.gAlertType = Main.AlertType.Mute Then Exit Sub
 
             ' Speech is tried only in Voice mode with speech available, and it speaks the link
             ' text, not the body. If Speak fails, a wave plays instead.
             If Not (Main.gAlertType = Main.AlertType.Voice And Main.bSpeechAvailable) OrElse Not Speak(text) Then
-                If alertWaw = AlertWav.Space Then
+                If alertWav = AlertWav.Space Then
                     Main.oSound.PlayWaveResource("notification.wav")
-                ElseIf alertWaw = AlertWav.NewMessage Then
+                ElseIf alertWav = AlertWav.NewMessage Then
                     Main.oSound.PlayWaveResource("bikebell.wav")
-                ElseIf alertWaw = AlertWav.Optoop Then
+                ElseIf alertWav = AlertWav.Optoop Then
                     Main.oSound.PlayWaveResource("optoop.wav")
-                ElseIf alertWaw = AlertWav.Whisper Then
+                ElseIf alertWav = AlertWav.Whisper Then
                     Main.oSound.PlayWaveResource("whisper.wav")
                 Else
                     ' AlertWav.Bells and any other value play bells.wav.

@@ -23,8 +23,8 @@ Public Class Sound
 
   Public Sub PlayWaveResource(wav As String)
     Try
-      Dim strReasourceNameSpace As String = Assembly.GetExecutingAssembly().GetName().Name.ToString()
-      Dim asmResources As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(strReasourceNameSpace & "." & wav)
+      Dim strResourceNameSpace As String = Assembly.GetExecutingAssembly().GetName().Name.ToString()
+      Dim asmResources As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(strResourceNameSpace & "." & wav)
       If asmResources Is Nothing Then
         Exit Sub
       End If
