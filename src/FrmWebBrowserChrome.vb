@@ -226,7 +226,7 @@ Public Class FrmWebBrowserChrome
         On Error Resume Next
 
         'PC is unlocked
-        If e.Reason.ToString = "SessionUnlock" Then
+        If e.Reason = SessionSwitchReason.SessionUnlock Then
             ' On unlock, the agent goes online only if currently offline and auto-online is on.
             ' The page is reloaded in every case.
             If Not bOnline Then
@@ -236,7 +236,7 @@ Public Class FrmWebBrowserChrome
             End If
 
             _browser.Reload()
-        ElseIf e.Reason.ToString = "SessionLock" Or e.Reason = SessionSwitchReason.SessionLogoff Then
+        ElseIf e.Reason = SessionSwitchReason.SessionLock Or e.Reason = SessionSwitchReason.SessionLogoff Then
             ' PC is locked
             ' I want to stop the applicaltion when the PC is Locked or user is signed off, in this method
             If gLogOffOnLock Then
@@ -274,7 +274,6 @@ Public Class FrmWebBrowserChrome
     End Sub
 
     Private Sub mainTimer_Tick(sender As System.Object, e As System.EventArgs) Handles mainTimer.Tick
-        Dim mPing As System.Net.NetworkInformation.Ping = Nothing
         Try
             ' The tick does nothing until gStartTime is reached. The designer sets the interval to
             ' 8000 ms.
@@ -291,11 +290,6 @@ Public Class FrmWebBrowserChrome
         Catch ex As Exception
             LogIT(gOperatorID & " | " & Now() & " | " & ex.Source.ToString() & " | " & "frmAlert.maintimer_tick")
 
-        Finally
-            If mPing IsNot Nothing Then
-                mPing.Dispose()
-                mPing = Nothing
-            End If
         End Try
     End Sub
 
@@ -392,7 +386,7 @@ Public Class FrmWebBrowserChrome
         If pc.ToLower.Contains("new version available") Then
             Select Case MsgBox("A new version is available. Would you like to download and install the new version?", MsgBoxStyle.YesNo, "New version")
                 Case MsgBoxResult.Yes
-                    LaunchBrowseWindow([String].Concat(gMainDomain, "/alerter"), "")
+                    LaunchBrowseWindow(gMainDomain & "/alerter", "")
                     nfiAlert.Visible = False
                     nfiAlert.Dispose()
                     CloseApp()
@@ -626,8 +620,7 @@ Public Class FrmWebBrowserChrome
 
         ' With the new panel and quickRefresh, the quick refresh runs without checking the page.
         ' Otherwise it runs only when a "visitors" element is present.
-        Dim conditional = isNewPanel AndAlso quickRefresh
-        If conditional Or Await IsElementPresent("visitors") Then
+        If (isNewPanel AndAlso quickRefresh) Or Await IsElementPresent("visitors") Then
             PanelHelper.QuickRefresh(isNewPanel, Me)
         End If
     End Sub

@@ -162,7 +162,7 @@ Public Class Login
                     My.Settings.emanr = If(chkRememberMe.Checked, Security.EncryptText(txtUsername.Text, "Alerter"), "")
                     My.Settings.ssap = If(chkRememberMe.Checked, Security.EncryptText(txtPassword.Text, "Alerter"), "")
 
-                    login_Load(e, e)
+                    Login_Load(sender, e)
 
                 Else
                     ' Display error to user

@@ -156,7 +156,7 @@ Public Class frmAlert
                         cboAlertType.SelectedIndex = dRow.AlertType
                         gAlertType = dRow.AlertType
                     Else
-                        cboAlertType.SelectedIndex = 0
+                        cboAlertType.SelectedIndex = AlertType.Sound
                         gAlertType = AlertType.Sound
                     End If
 
@@ -181,7 +181,7 @@ Public Class frmAlert
                         gNewTicketAlert = dRow.NewTicketAlert
                     Else
                         chkTicketEvents.Checked = True
-                        gNewTicketAlert = CInt(-1)
+                        gNewTicketAlert = -1
                     End If
 
                     If Not dRow.IsAutoOnlineNull Then
@@ -189,7 +189,7 @@ Public Class frmAlert
                         gAutoOnline = dRow.AutoOnline
                     Else
                         chkAutoOnline.Checked = True
-                        gAutoOnline = CInt(-1)
+                        gAutoOnline = -1
                     End If
 
                 End If
@@ -251,8 +251,7 @@ Public Class frmAlert
         End If
 
         For Each Voice As SpeechLib.ISpeechObjectToken In oVoice.GetVoices
-            Dim VoiceName As String = Voice.GetDescription(0)
-            cboVOX.Items.Add(VoiceName)
+            cboVOX.Items.Add(Voice.GetDescription(0))
         Next
 
         ' Speech counts as available only if at least one installed voice was listed.
@@ -424,7 +423,6 @@ Public Class frmAlert
             oResult As Integer, oOperatorIsOnline As Integer
 
         Try
-            Dim oMainTimer As clsIdle = New clsIdle()
             NewAlertAvailable = False
             ' Ticks before gStartTime do nothing at all, not even the idle check.
             If Now < gStartTime Then Return
@@ -584,7 +582,6 @@ Public Class frmAlert
                     Dim dSet As Settings
                     Dim dRow As Settings.MainRow
 
-                    ofiConfig = New System.IO.FileInfo(ConfigPathname)
                     If ofiConfig.Exists Then
                         dSet = New Settings
                         dSet.ReadXml(ConfigPathname, System.Data.XmlReadMode.IgnoreSchema)
@@ -679,8 +676,8 @@ Public Class frmAlert
     End Sub
 
     Private Sub cboAlertType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboAlertType.SelectedIndexChanged
-        ' Index 1 is "Voice", matching the designer's item order.
-        If cboAlertType.SelectedIndex = 1 Then
+        ' AlertType follows the designer's item order.
+        If cboAlertType.SelectedIndex = AlertType.Voice Then
             lblVoice.Visible = True
             cboVOX.Visible = True
         Else

@@ -9,9 +9,9 @@ Public Class preferences
         Me.Close()
     End Sub
     Private Sub cboAlertType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboAlertType.SelectedIndexChanged
-        ' Index 1 is the "Voice" item, but Load tests the item text instead, so both must change
-        ' together if the items are reordered.
-        If cboAlertType.SelectedIndex = 1 Then
+        ' AlertType follows the item order, but Load tests the item text instead, so both must
+        ' change together if the items are reordered.
+        If cboAlertType.SelectedIndex = AlertType.Voice Then
             lblVoice.Visible = True
             cboVOX.Visible = True
         Else
@@ -79,11 +79,8 @@ Public Class preferences
                     oVoice = New SpeechLib.SpVoice
                 End If
 
-                Dim sSpeaker As String
-
                 For Each speaker As SpeechLib.ISpeechObjectToken In oVoice.GetVoices("", "")
-                    sSpeaker = speaker.GetDescription(0)
-                    cboVOX.Items.Add(sSpeaker)
+                    cboVOX.Items.Add(speaker.GetDescription(0))
                 Next
             Catch ex As Exception
                 LogIT("preferences_Load voices: " & ex.Message)

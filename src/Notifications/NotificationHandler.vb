@@ -135,8 +135,7 @@ Public Class NotificationHandler
                     End If
                 End If
             Case "call.forward_connecting"
-                Dim str As String = notification.Key
-                Main.chromiumBrowser.UpdateCallStatus(str)
+                Main.chromiumBrowser.UpdateCallStatus(notification.Key)
             Case "call.forward_connected"
                 Main.chromiumBrowser.UpdateCallStatus(notification.Key)
             Case "call.forward_closed"

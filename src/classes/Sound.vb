@@ -23,7 +23,7 @@ Public Class Sound
 
   Public Sub PlayWaveResource(wav As String)
     Try
-      Dim strResourceNameSpace As String = Assembly.GetExecutingAssembly().GetName().Name.ToString()
+      Dim strResourceNameSpace As String = Assembly.GetExecutingAssembly().GetName().Name
       Dim asmResources As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(strResourceNameSpace & "." & wav)
       If asmResources Is Nothing Then
         Exit Sub
