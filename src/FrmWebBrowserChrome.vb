@@ -308,8 +308,8 @@ Public Class FrmWebBrowserChrome
 
     End Sub
 
-    Public Sub ExecuteJS(functionName As String)
-        _browser.ExecuteScriptAsync(functionName)
+    Public Sub ExecuteJS(script As String)
+        _browser.ExecuteScriptAsync(script)
     End Sub
 
     Public Sub ExecuteJS(functionName As String, param As Object)
@@ -372,18 +372,18 @@ Public Class FrmWebBrowserChrome
     End Sub
 
     Private Sub UpdateToolStripItem_Click(sender As System.Object, e As System.EventArgs) Handles UpdateToolStripItem.Click
-        Dim pc As String
+        Dim updateResponse As String
 
         ' The update check is a plain text match on the reply, ignoring case. Choosing Yes opens
         ' the download page, removes the tray icon and closes the app.
         ' A check that fails (no network, server down) is logged and changes nothing.
         Try
-            pc = New WebClient().DownloadString(gMainDomain + "/evlatro/webservices/checkversion.aspx?ver=" + Application.ProductVersion)
+            updateResponse = New WebClient().DownloadString(gMainDomain + "/evlatro/webservices/checkversion.aspx?ver=" + Application.ProductVersion)
         Catch ex As Exception
             Main.LogIT(ex.Message & " | FrmWebBrowserChrome.UpdateToolStripItem_Click")
             Return
         End Try
-        If pc.ToLower.Contains("new version available") Then
+        If updateResponse.ToLower.Contains("new version available") Then
             Select Case MsgBox("A new version is available. Would you like to download and install the new version?", MsgBoxStyle.YesNo, "New version")
                 Case MsgBoxResult.Yes
                     LaunchBrowseWindow(gMainDomain & "/alerter", "")
