@@ -84,7 +84,7 @@ Public Class JobTests
         SignIn("oldop", "oldpass")
         Assert.True(Ui(Function() Browser.SettingsMenu.Visible AndAlso Not Browser.pnlLoading.Visible))
         WaitFor(Function() Main.bOnline)
-        Assert.Equal("1", ServerStatus("oldop"))
+        WaitFor(Function() ServerStatus("oldop") = "1")
         ' An old panel whose status link has an empty rel reads as offline.
         Browser.ExecuteJS("document.getElementById('aOnlineOffline').setAttribute('rel', ''); winApp = undefined")
         Ui(Function() Browser.DocumentCompleted()).Wait()
